@@ -8,8 +8,8 @@ Public Class Encriptacion
     Private clave As String
     Private ByteSourceText() As Byte
     Private ByteHash() As Byte
-    Private _Key As Object = "PLACEHOLDER_BASE64_KEY"
-    Private _IV As Object = "PLACEHOLDER_BASE64_IV"
+    Private _Key As Object = "2uqMalwcWxnGW7u5T+68Vg=="
+    Private _IV As Object = "mj1rr4hAnXM="
     Private oMd5 As MD5CryptoServiceProvider
     Private Ue As New UnicodeEncoding
     Private saEnc As SymmetricAlgorithm
