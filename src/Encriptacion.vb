@@ -9,7 +9,7 @@ Public Class Encriptacion
     Private ByteSourceText() As Byte
     Private ByteHash() As Byte
     Private _Key As Object = "2uqMalwcWxnGW7u5T+68Vg=="
-    Private _IV As Object = "mj1rr4hAnXM="
+    Private _IV As Object = "mj1rr4hAnXNY74xPvD8/qQ=="
     Private oMd5 As MD5CryptoServiceProvider
     Private Ue As New UnicodeEncoding
     Private saEnc As SymmetricAlgorithm
@@ -60,8 +60,9 @@ Public Class Encriptacion
 
         saEnc = SymmetricAlgorithm.Create(Tipo.ToString)
 
-        saEnc.Key = Convert.FromBase64String(_Key)
-        saEnc.IV = Convert.FromBase64String(_IV)
+        ' La llave y el vector se cortan al tamaño del algoritmo
+        saEnc.Key = Convert.FromBase64String(_Key).Take(saEnc.KeySize \ 8).ToArray
+        saEnc.IV = Convert.FromBase64String(_IV).Take(saEnc.BlockSize \ 8).ToArray
         encryptor = saEnc.CreateEncryptor()
         ms = New MemoryStream
         encrypto = New CryptoStream(ms, encryptor, CryptoStreamMode.Write)
@@ -80,7 +81,7 @@ Public Class Encriptacion
         Dim IV As Byte() = Convert.FromBase64String(pIV)
         Dim EncBuff As Byte() = Convert.FromBase64String(Valor)
         Dim msTemp As New MemoryStream(EncBuff)
-        Dim decryptor As ICryptoTransform = oAES.CreateDecryptor(Key, IV)
+        Dim decryptor As ICryptoTransform = oAES.CreateDecryptor(Key.Take(oAES.KeySize \ 8).ToArray, IV.Take(oAES.BlockSize \ 8).ToArray)
         Dim msPlaintext As New MemoryStream
         Dim decrypto As New CryptoStream(msPlaintext, decryptor, CryptoStreamMode.Write)
         decrypto.Write(msTemp.ToArray, 0, msTemp.ToArray.Length)

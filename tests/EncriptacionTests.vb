@@ -15,10 +15,12 @@ Public Class EncriptacionTests
         Assert.Equal(esperado, ex.Message)
     End Sub
 
-    '''<summary>La llave propia sirve para TripleDES y RC2</summary>
+    '''<summary>La llave propia sirve para los cuatro algoritmos</summary>
     <Theory>
+    <InlineData(Encriptacion.Algoritmo.DES)>
     <InlineData(Encriptacion.Algoritmo.TripleDES)>
     <InlineData(Encriptacion.Algoritmo.RC2)>
+    <InlineData(Encriptacion.Algoritmo.Rijndael)>
     Public Sub Encriptar_YDesencriptarConLaLlavePropia(ByVal tipo As Encriptacion.Algoritmo)
         Dim oEnc As New Encriptacion
         Dim cifrado As String = oEnc.Encriptar("canción", tipo)
