@@ -75,13 +75,13 @@ Public Class Encriptacion
 
     '''<summary>Método para realizar la desencriptación</summary>
     Public Function Desencriptar(ByVal Valor As String, ByVal pKey As String, ByVal pIV As String, ByVal Tipo As Algoritmo) As String
-        Dim oAES As SymmetricAlgorithm = SymmetricAlgorithm.Create(Tipo.ToString)
+        Dim saDec As SymmetricAlgorithm = SymmetricAlgorithm.Create(Tipo.ToString)
         Dim strDecrypted As String
         Dim Key As Byte() = Convert.FromBase64String(pKey)
         Dim IV As Byte() = Convert.FromBase64String(pIV)
         Dim EncBuff As Byte() = Convert.FromBase64String(Valor)
         Dim msTemp As New MemoryStream(EncBuff)
-        Dim decryptor As ICryptoTransform = oAES.CreateDecryptor(Key.Take(oAES.KeySize \ 8).ToArray, IV.Take(oAES.BlockSize \ 8).ToArray)
+        Dim decryptor As ICryptoTransform = saDec.CreateDecryptor(Key.Take(saDec.KeySize \ 8).ToArray, IV.Take(saDec.BlockSize \ 8).ToArray)
         Dim msPlaintext As New MemoryStream
         Dim decrypto As New CryptoStream(msPlaintext, decryptor, CryptoStreamMode.Write)
         decrypto.Write(msTemp.ToArray, 0, msTemp.ToArray.Length)
