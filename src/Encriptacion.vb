@@ -8,8 +8,8 @@ Public Class Encriptacion
     Private clave As String
     Private ByteSourceText() As Byte
     Private ByteHash() As Byte
-    Private _Key As Object = "2uqMalwcWxnGW7u5T+68Vg=="
-    Private _IV As Object = "mj1rr4hAnXNY74xPvD8/qQ=="
+    Private _Key As String = "2uqMalwcWxnGW7u5T+68Vg=="
+    Private _IV As String = "mj1rr4hAnXNY74xPvD8/qQ=="
     Private oMd5 As MD5CryptoServiceProvider
     Private Ue As New UnicodeEncoding
     Private saEnc As SymmetricAlgorithm
@@ -80,11 +80,10 @@ Public Class Encriptacion
         Dim Key As Byte() = Convert.FromBase64String(pKey)
         Dim IV As Byte() = Convert.FromBase64String(pIV)
         Dim EncBuff As Byte() = Convert.FromBase64String(Valor)
-        Dim msTemp As New MemoryStream(EncBuff)
         Dim decryptor As ICryptoTransform = saDec.CreateDecryptor(Key.Take(saDec.KeySize \ 8).ToArray, IV.Take(saDec.BlockSize \ 8).ToArray)
         Dim msPlaintext As New MemoryStream
         Dim decrypto As New CryptoStream(msPlaintext, decryptor, CryptoStreamMode.Write)
-        decrypto.Write(msTemp.ToArray, 0, msTemp.ToArray.Length)
+        decrypto.Write(EncBuff, 0, EncBuff.Length)
         decrypto.FlushFinalBlock()
         strDecrypted = System.Text.Encoding.Default.GetString(msPlaintext.ToArray)
         Return strDecrypted
@@ -95,13 +94,11 @@ Public Class Encriptacion
 #Region "Llave y Vector de Inicialización"
 
     Public Function GetKey() As String
-        Dim sKey As String = _Key
-        Return sKey
+        Return _Key
     End Function
 
     Public Function GetIV() As String
-        Dim sIV As String = _IV
-        Return sIV
+        Return _IV
     End Function
 
 #End Region
